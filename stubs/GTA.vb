@@ -1,4 +1,4 @@
-' Stand-in for the game and its script host: a world in memory.
+' Stand-in for the game and its script host: a world in memory, and Main for the host.
 ' Settings, Unarmed and Model are their owners.
 Public Class Script
     Public Shared Player As Player
@@ -22,6 +22,29 @@ Public Class Script
         Dim file = "Scripts/" & [GetType]().Name & ".ini", key As Keys
         Return If(IO.File.Exists(file) AndAlso [Enum].TryParse(Text.RegularExpressions.Regex.Match(IO.File.ReadAllText(file), "\[" & category & "][^[]*\n" & name & "=(\w+)").Groups(1).Value, key), key, def)
     End Function
+
+    Shared Sub Main(args As String())
+        Player = New Player
+        Dim c = Player.Character, line = Console.ReadLine(), key As Keys, scripts = (From t In Reflection.Assembly.LoadFrom(args(0)).GetTypes() Where t.IsSubclassOf(GetType(Script)) Select Activator.CreateInstance(t)).ToList()
+        Peds = New List(Of Ped) From {c}
+        Do Until line Is Nothing
+            Dim p = Split(line)
+            If p.Length = 4 Then
+                Peds.Add(New Ped With {.RelationshipGroup = [Enum].Parse(GetType(RelationshipGroup), p(0)), .Position = New Vector3 With {.X = p(1), .Y = p(2), .Z = p(3)}})
+            ElseIf line = "car" Or line = "bike" Then
+                c.CurrentVehicle = New Vehicle With {.isBike = line = "bike"}
+                c.isInVehicle = True
+            Else
+                [Enum].TryParse(line, key)
+                For Each s As Script In scripts
+                    s.KeyDownEvent?.Invoke(s, New KeyEventArgs)
+                    If s.Bound.ContainsKey(key) Then s.Bound(key)()
+                Next
+                Console.WriteLine($"{c.Animation.Playing}, {c.Weapons.InHand}, wanted {Player.WantedLevel}, fought by{String.Concat(From x In Peds Where x.Task.Fighting Is c Select " " & Peds.IndexOf(x))}")
+            End If
+            line = Console.ReadLine()
+        Loop
+    End Sub
 End Class
 
 Public Class KeyEventArgs
