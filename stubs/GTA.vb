@@ -25,7 +25,7 @@ Public Class Script
 
     Shared Sub Main(args As String())
         Player = New Player
-        Dim c = Player.Character, line = Console.ReadLine(), key As Keys, scripts = (From t In Reflection.Assembly.LoadFrom(args(0)).GetTypes() Where t.IsSubclassOf(GetType(Script)) Select Activator.CreateInstance(t)).ToList()
+        Dim c = Player.Character, key As Keys, scripts = (From t In Reflection.Assembly.LoadFrom(args(0)).GetTypes() Where t.IsSubclassOf(GetType(Script)) Select Activator.CreateInstance(t)).ToList(), line = Console.ReadLine()
         Peds = New List(Of Ped) From {c}
         Do Until line Is Nothing
             Dim p = Split(line)
