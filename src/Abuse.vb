@@ -22,7 +22,7 @@ Public Class Abuse
         BindKey(Settings.GetValueKey("Abuse", "HotKeys", Keys.J), AddressOf Me.StartAbuse)
     End Sub
 
-    Private Sub Animation_KeyDown(ByVal sender As Object, ByVal e As GTA.KeyEventArgs) Handles Me.KeyDown
+    Private Sub Abuse_KeyDown(ByVal sender As Object, ByVal e As GTA.KeyEventArgs) Handles Me.KeyDown
 
     End Sub
 
