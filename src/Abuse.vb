@@ -8,7 +8,7 @@ Public Class Abuse
     Dim AbuseAnimSet As New AnimationSet("missroman4")
     Private Abuseflags As AnimationFlags = 3328
     Dim AbuseSound As SoundPlayer
-    Dim AbuseBike As New AnimationSet("bikeanim")
+    Dim AbuseBikeAnimSet As New AnimationSet("bikeanim")
 
     Public Sub New()
         Me.Interval = 10
@@ -35,7 +35,7 @@ Public Class Abuse
         ' reaction unarmed.
         If Exists(Player.Character.CurrentVehicle) AndAlso Player.Character.isInVehicle Then
             If Player.Character.CurrentVehicle.Model.isBike Then
-                Player.Character.Animation.Play(AbuseBike, "bike_anim", 8, Abuseflags)
+                Player.Character.Animation.Play(AbuseBikeAnimSet, "bike_anim", 8, Abuseflags)
             End If
         End If
         If Exists(Player.Character.CurrentVehicle) AndAlso Player.Character.isInVehicle Then
